@@ -467,9 +467,9 @@ Public Class PDA101
                             J62_01.Text = openwin1.Grid1(RowIndex1, 0).ToString.Trim
                             J62_02.Text = openwin1.Grid1(RowIndex1, 1).ToString.Trim
                             J62_24A.Text = openwin1.Grid1(RowIndex1, 2).ToString.Trim
-                            ' The picker's column 5 value is shown as is. J62_01_LostFocus instead
-                            ' shows 100 minus J62_72, for example 15 gives "85%".
-                            J62_72.Text = CType(openwin1.Grid1(RowIndex1, 5).ToString, Double).ToString.Trim & "%"
+                            ' The picker's column 5 is J62_72. As in J62_01_LostFocus, the label shows
+                            ' 100 minus it, for example 15 gives "85%".
+                            J62_72.Text = (100 - CType(openwin1.Grid1(RowIndex1, 5).ToString, Double)).ToString.Trim & "%"
                             J62_72.Visible = True
                             btnOpWin.Visible = False
                             J62_01.Focus()

@@ -4,6 +4,7 @@ Public Class openwinTests
         Program.Database()
     End Sub
 
+    ' The picker's rate is the one a typed client code shows: 100 - J62_72 (10 for C002).
     <Fact>
     Public Sub ClientPickerFillsTheClient()
         Using p As New Program
@@ -11,7 +12,7 @@ Public Class openwinTests
             Dim picker As openwin = p.Find(Of openwin)()
             Assert.Equal(3, CType(picker.Grid1.DataSource, DataTable).Rows.Count)
             p.Click(picker.Grid1, row:=1)
-            Assert.Equal("C002 Best Mart B", String.Join(" ", p.PDA101.J62_01.Text, p.PDA101.J62_02.Text, p.PDA101.J62_24A.Text))
+            Assert.Equal("C002 Best Mart B 90%", String.Join(" ", p.PDA101.J62_01.Text, p.PDA101.J62_02.Text, p.PDA101.J62_24A.Text, p.PDA101.J62_72.Text))
         End Using
     End Sub
 
