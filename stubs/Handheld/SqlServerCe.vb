@@ -2,7 +2,6 @@
 ' only on Windows CE. It holds just the members that ccmartRF calls and hands the work to SQLite through
 ' Mono.Data.Sqlite, so the local database is a SQLite file. Translate maps what SQL Server Compact
 ' accepts and SQLite does not, in the statements that ccmartRF sends.
-Imports System.Data
 Imports System.Text.RegularExpressions
 Imports Mono.Data.Sqlite
 
