@@ -75,8 +75,9 @@ Public Class PDA101Tests
             p.Type(p.PDA101.J66_52, "5", enter:=False)
             p.Type(p.PDA101.J66_09, "rush")
             Assert.Equal("已有此條碼，將以修改方式異動!!", p.Message())
-            Assert.Equal(1, Lines().Rows.Count)
-            Assert.Equal("5 rush", Lines().Rows(0)("J66_52").ToString & " " & Lines().Rows(0)("J66_09").ToString)
+            Dim kept As DataTable = Lines()
+            Assert.Equal(1, kept.Rows.Count)
+            Assert.Equal("5 rush", kept.Rows(0)("J66_52").ToString & " " & kept.Rows(0)("J66_09").ToString)
         End Using
     End Sub
 
