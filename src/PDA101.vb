@@ -73,6 +73,7 @@ Public Class PDA101
             Ccmd.CommandText = "CREATE UNIQUE INDEX J66_K ON J66 (J66_01,J66_02)  "
             Ccmd.ExecuteNonQuery()
         End If
+        Ccon.Close()
     End Sub
 
     Sub CreateGrid()
@@ -534,6 +535,8 @@ Public Class PDA101
                     MsgBox("Client Code can not be blank!!")
                     J63_08.Text = ""
                     J63_08.Focus()
+                    isEnter = "N"
+                    Exit Sub
                 End If
                 J63_02.Text = ""
                 J63_02.Text = ScalarCe("select J63_02 from J63 where J63_08=@p0", J63_08.Text.Trim)
@@ -667,6 +670,7 @@ Public Class PDA101
         bluetooth1.J66_01c.Text = J62_02.Text.Trim
         bluetooth1.txtCount.Text = "1"
         bluetooth1.ShowDialog()
+        bluetooth1.Dispose()
     End Sub
 
     Private Sub J66_52_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles J66_52.GotFocus
