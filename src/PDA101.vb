@@ -838,9 +838,9 @@ Public Class PDA101
                 Exit Sub
             End If
             ConnectionString.Open()
-            For Each xxcc As DataRow In dss.Tables("Header").Rows
+            For Each clientRow As DataRow In dss.Tables("Header").Rows
                 Dim TWJ66_01 As String = ""
-                TWJ66_01 = xxcc("J66_01").ToString.Trim
+                TWJ66_01 = clientRow("J66_01").ToString.Trim
                 If TWJ66_01.Trim <> "" Then
                     If Not (dss.Tables("J66") Is Nothing) Then dss.Tables("J66").Clear()
                     sql = "SELECT J66_01,J66_02,J66_09,J66_52 " & _
@@ -878,17 +878,17 @@ Public Class PDA101
                     Dim cmd As New SqlClient.SqlCommand("", ConnectionString)
                     cmd.CommandText = "INSERT J35 (J35_01,J35_02,J35_03,J35_06,J35_09,J35_50,J35_52,J35_96,J35_97) " & _
                                       "values (@J35_01,@J35_02,@J35_03,@J35_06,@J35_09,@J35_50,@J35_52,@J35_96,CONVERT(VARCHAR,GETDATE(),120)) "
-                    For Each kk As DataRow In dss.Tables("J66").Rows
+                    For Each lineRow As DataRow In dss.Tables("J66").Rows
                         cmd.Parameters.Clear()
-                        cmd.Parameters.Add("@J35_01", SqlDbType.NVarChar).Value = kk("J66_01").ToString.Trim
+                        cmd.Parameters.Add("@J35_01", SqlDbType.NVarChar).Value = lineRow("J66_01").ToString.Trim
                         cmd.Parameters.Add("@J35_02", SqlDbType.NVarChar).Value = J35_02.ToString.Trim
-                        cmd.Parameters.Add("@J35_03", SqlDbType.NVarChar).Value = kk("J66_02").ToString.Trim
+                        cmd.Parameters.Add("@J35_03", SqlDbType.NVarChar).Value = lineRow("J66_02").ToString.Trim
                         ' UserID here is this form's hidden label, not Form1.UserID, which the
                         ' local insert writes to J66_96.
                         cmd.Parameters.Add("@J35_06", SqlDbType.NVarChar).Value = UserID.Text.Trim
-                        cmd.Parameters.Add("@J35_09", SqlDbType.NVarChar).Value = kk("J66_09").ToString.Trim
+                        cmd.Parameters.Add("@J35_09", SqlDbType.NVarChar).Value = lineRow("J66_09").ToString.Trim
                         cmd.Parameters.Add("@J35_50", SqlDbType.NVarChar).Value = seqNo
-                        cmd.Parameters.Add("@J35_52", SqlDbType.NVarChar).Value = kk("J66_52").ToString.Trim
+                        cmd.Parameters.Add("@J35_52", SqlDbType.NVarChar).Value = lineRow("J66_52").ToString.Trim
                         cmd.Parameters.Add("@J35_96", SqlDbType.NVarChar).Value = UserID.Text.Trim
                         cmd.ExecuteNonQuery()
 
@@ -897,7 +897,7 @@ Public Class PDA101
                         ' Local J66 rows are removed after upload only when J60_04 is "Y".
                         ' Otherwise they stay and would be sent again by the next upload.
                         If J60_04 = "Y" Then
-                            Conditions.Add(New String() {kk("J66_01").ToString.Trim, kk("J66_02").ToString.Trim})
+                            Conditions.Add(New String() {lineRow("J66_01").ToString.Trim, lineRow("J66_02").ToString.Trim})
                         End If
 
                         ProgressBar1.Value += 1
