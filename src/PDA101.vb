@@ -699,24 +699,24 @@ Public Class PDA101
         IP = String_ReturnCe("select J60_01 from J60 where 1=1 ")
         DBname = String_ReturnCe("select J60_02 from J60 where 1=1 ")
 
-        Dim exitCode As Boolean = True
+        Dim Connected As Boolean = True
 
         ' The 3-second timeout makes a failed direct connection fall through quickly to the mobile
         ' data path below.
-        Dim ConnectionString As New SqlConnection("Data Source=" & IP & ";Initial Catalog=" & DBname & ";Persist Security Info=True;User ID=sa;Password=YOUR_PASSWORD;Connection Timeout=3")
+        Dim ServerConn As New SqlConnection("Data Source=" & IP & ";Initial Catalog=" & DBname & ";Persist Security Info=True;User ID=sa;Password=YOUR_PASSWORD;Connection Timeout=3")
 
         Try
 
             Message.Text = "Check network connection.."
-            ConnectionString.Open()
+            ServerConn.Open()
 
-            ConnectionString.Close()
+            ServerConn.Close()
         Catch connEx As Exception
-            exitCode = False
+            Connected = False
         End Try
 
         ' A reachable server uploads at once and never touches the data link.
-        If exitCode Then
+        If Connected Then
 
             Message.Text = "Data upload.."
             UploadJ66()
@@ -756,7 +756,7 @@ Public Class PDA101
                     myReq.Timeout = 10000
                     myReq.Method = "GET"
                     Dim myResp As WebResponse = myReq.GetResponse()
-                    exitCode = True
+                    Connected = True
                     myResp.Close()
 
                     Exit Do
@@ -768,7 +768,7 @@ Public Class PDA101
                 End Try
             Loop
             Me.Enabled = False
-            If exitCode Then
+            If Connected Then
 
                 Message.Text = "Data upload.."
                 UploadJ66()
@@ -809,7 +809,7 @@ Public Class PDA101
     Sub UploadJ66()
         ralmevoRF_log("Order data upload begins", 0)
         Dim Conditions As New System.Collections.Generic.List(Of String())
-        Dim ConnectionString As New SqlClient.SqlConnection("Data Source=" & IP & ";Initial Catalog=" & DBname & ";Persist Security Info=True;User ID=sa;Password=YOUR_PASSWORD")
+        Dim ServerConn As New SqlClient.SqlConnection("Data Source=" & IP & ";Initial Catalog=" & DBname & ";Persist Security Info=True;User ID=sa;Password=YOUR_PASSWORD")
         Dim cconn As New SqlCeConnection(ConnectStringCe)
         Try
             ' The "/" in this format is the current culture's date separator, so the stored date
@@ -837,7 +837,7 @@ Public Class PDA101
                 Me.Enabled = True
                 Exit Sub
             End If
-            ConnectionString.Open()
+            ServerConn.Open()
             For Each clientRow As DataRow In dss.Tables("Header").Rows
                 Dim TWJ66_01 As String = ""
                 TWJ66_01 = clientRow("J66_01").ToString.Trim
@@ -864,7 +864,7 @@ Public Class PDA101
                     ' J35_50 continues per client and per upload date. For example, if the server
                     ' already holds 1 to 3 for this client today, this client's lines get 4, 5 and
                     ' 6. The MAX is read once per client, then counted up locally.
-                    Dim CmdSCH As New SqlClient.SqlCommand("SELECT ISNULL(Max(J35_50),0)+1 FROM J35 WITH (NOLOCK) WHERE J35_01=@J35_01 AND J35_02=@J35_02", ConnectionString)
+                    Dim CmdSCH As New SqlClient.SqlCommand("SELECT ISNULL(Max(J35_50),0)+1 FROM J35 WITH (NOLOCK) WHERE J35_01=@J35_01 AND J35_02=@J35_02", ServerConn)
                     CmdSCH.Parameters.Add("@J35_01", SqlDbType.NVarChar).Value = TWJ66_01
                     CmdSCH.Parameters.Add("@J35_02", SqlDbType.NVarChar).Value = J35_02
                     Dim dr As SqlClient.SqlDataReader = CmdSCH.ExecuteReader()
@@ -875,7 +875,7 @@ Public Class PDA101
 
                     ' Each line is its own INSERT with no enclosing transaction. Lines sent before
                     ' an error stay on the server.
-                    Dim cmd As New SqlClient.SqlCommand("", ConnectionString)
+                    Dim cmd As New SqlClient.SqlCommand("", ServerConn)
                     cmd.CommandText = "INSERT J35 (J35_01,J35_02,J35_03,J35_06,J35_09,J35_50,J35_52,J35_96,J35_97) " & _
                                       "values (@J35_01,@J35_02,@J35_03,@J35_06,@J35_09,@J35_50,@J35_52,@J35_96,CONVERT(VARCHAR,GETDATE(),120)) "
                     For Each lineRow As DataRow In dss.Tables("J66").Rows
@@ -912,7 +912,7 @@ Public Class PDA101
             MsgBox("Data uploaded successfully!!")
             ralmevoRF_log("Data uploaded successfully", 0)
             cconn.Close()
-            ConnectionString.Close()
+            ServerConn.Close()
 
         Catch ex As Exception
             ' When an upload fails partway, only the lines already inserted on the server are in
@@ -926,7 +926,7 @@ Public Class PDA101
             MsgBox("Data upload failed!!")
             ralmevoRF_log("Data upload failed:" & ex.ToString, 0)
             cconn.Close()
-            ConnectionString.Close()
+            ServerConn.Close()
         End Try
     End Sub
 
