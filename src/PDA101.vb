@@ -850,7 +850,6 @@ Public Class PDA101
 
                     Dim das1 As New SqlCeDataAdapter(sql, cconn)
                     das1.SelectCommand.Parameters.Add("@J66_01", SqlDbType.NVarChar).Value = TWJ66_01.Trim
-                    If Not (dss.Tables("J66") Is Nothing) Then dss.Tables("J66").Clear()
                     das1.Fill(dss, "J66")
 
                     ' Value is reset to 0 before Maximum shrinks to this client's row count, so
@@ -881,7 +880,7 @@ Public Class PDA101
                     For Each lineRow As DataRow In dss.Tables("J66").Rows
                         cmd.Parameters.Clear()
                         cmd.Parameters.Add("@J35_01", SqlDbType.NVarChar).Value = lineRow("J66_01").ToString.Trim
-                        cmd.Parameters.Add("@J35_02", SqlDbType.NVarChar).Value = J35_02.ToString.Trim
+                        cmd.Parameters.Add("@J35_02", SqlDbType.NVarChar).Value = J35_02
                         cmd.Parameters.Add("@J35_03", SqlDbType.NVarChar).Value = lineRow("J66_02").ToString.Trim
                         ' UserID here is this form's hidden label, not Form1.UserID, which the
                         ' local insert writes to J66_96.
