@@ -10,7 +10,7 @@ Module Module1
     End Sub
 
     ' True when the table is absent.
-    Public Function ChkTableExists(ByVal TableName As String, ByVal Ccmd As SqlCeCommand) As Boolean
+    Public Function ChkTableMissing(ByVal TableName As String, ByVal Ccmd As SqlCeCommand) As Boolean
         Ccmd.CommandText = "SELECT COUNT(*) FROM INFORMATION_SCHEMA.TABLES WHERE TABLE_NAME = @TABLE_NAME"
         Ccmd.Parameters.Clear()
         Ccmd.Parameters.Add("@TABLE_NAME", SqlDbType.NVarChar).Value = TableName

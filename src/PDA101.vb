@@ -28,7 +28,7 @@ Public Class PDA101
         Ccon.Open()
         Dim Ccmd As SqlCeCommand = New SqlCeCommand("", Ccon)
         ' A True result is handled here as J63 being absent.
-        If ChkTableExists("J63", Ccmd) = True Then
+        If ChkTableMissing("J63", Ccmd) = True Then
             MsgBox("No data, please click download!!")
             Ccon.Close()
             Me.Close()
@@ -55,7 +55,7 @@ Public Class PDA101
         Dim Ccmd As SqlCeCommand = New SqlCeCommand("", Ccon)
         ' A True result is handled as J66 being absent, so the table and index are created only
         ' once.
-        If ChkTableExists("J66", Ccmd) = True Then
+        If ChkTableMissing("J66", Ccmd) = True Then
             Ccmd.CommandText = "create table J66 (  " & _
                                                     "J66_01  nvarchar(8)   , " & _
                                                     "J66_02  nvarchar(20)  , " & _
